@@ -1,0 +1,3 @@
+Public Class frmLoadPal
+
+End Class
