@@ -1,0 +1,136 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>One test for each job, J1 to J10, driving Form1 through its own buttons and dialogs.</summary>
+Public Class JobTests
+    <Fact>
+    Sub J1_TheProgramOpensForm1WithStraightLines()
+        Dim title As String = Nothing, straight As Boolean
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                Dim form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+                If form Is Nothing Then Exit Sub
+                timer.Stop()
+                title = form.Text
+                If TypeOf form Is Form1 Then
+                    CType(form.Controls("chkColoredLines"), CheckBox).Checked = False
+                    Dim picture = Diagram(form)
+                    straight = Enumerable.Range(0, 15).All(Function(i) picture.GetPixel(i * 16 + 8, 136).ToArgb() = Color.Black.ToArgb() AndAlso picture.GetPixel(i * 16 + 4, 136).ToArgb() <> Color.Black.ToArgb())
+                End If
+                form.Close()
+            End Sub
+        timer.Start()
+        GetType(Form1).Assembly.EntryPoint.Invoke(Nothing, {New String() {}})
+        timer.Dispose()
+        Assert.Equal("Palette Converter", title)
+        Assert.True(straight)
+    End Sub
+
+    <Fact>
+    Sub J2_LoadTPLReadsFifteenMaskedColours()
+        Using form = Open()
+            Dim file = WriteTPL(Palette(Function(i) If(i < 2, Color.White, OldColour(i - 2)), 17))
+            Click(form, "btnOldTPL", Pick(file, "Open"), Start(2, 2))
+            Dim picture = Diagram(form)
+            Assert.All(Enumerable.Range(0, 15), Sub(i) Assert.Equal(OldColour(i).ToArgb(), picture.GetPixel(i * 16 + 8, 8).ToArgb()))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub J3_LoadBINReadsFifteenMaskedColours()
+        Using form = Open()
+            Click(form, "btnOldBIN", Pick(WriteBIN(Palette(AddressOf OldColour)), "Open"), Start(0, 0))
+            Dim picture = Diagram(form)
+            Assert.All(Enumerable.Range(0, 15), Sub(i) Assert.Equal(OldColour(i).ToArgb(), picture.GetPixel(i * 16 + 8, 8).ToArgb()))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub J4_LoadingANewPaletteMatchesColoursThenFillsTheLowestUnused()
+        Using form = Open()
+            LoadBoth(form)
+            Dim picture = Diagram(form)
+            Assert.All(Enumerable.Range(0, 15), Sub(j) Assert.Equal(SavedColour(j).ToArgb(), picture.GetPixel(j * 16 + 8, 258).ToArgb()))
+            Assert.All(Enumerable.Range(0, 15), Sub(j) Assert.Equal(NewColour(j).ToArgb(), picture.GetPixel(j * 16 + 8, 266).ToArgb()))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub J5_DraggingSwapsTheTwoTargets()
+        Using form = Open()
+            LoadBoth(form)
+            ' Old 0 goes to new 10 and old 11 to new 3; the drag swaps them.
+            Mouse(form, "OnMouseDown", 8, 8)
+            Mouse(form, "OnMouseUp", 56, 264)
+            Dim picture = Diagram(form)
+            Dim landed = Enumerable.Range(0, 15).Select(Function(j) picture.GetPixel(j * 16 + 8, 258).ToArgb()).ToList()
+            Assert.Equal(OldColour(0).ToArgb(), landed(3))
+            Assert.Equal(OldColour(11).ToArgb(), landed(10))
+            Assert.Equal(Palette(AddressOf OldColour).Select(Function(c) c.ToArgb()).OrderBy(Function(c) c), landed.OrderBy(Function(c) c))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub J6_ColoredLinesUseTheOldColoursOrBlack()
+        Using form = Open()
+            Click(form, "btnOldTPL", Pick(WriteTPL(Palette(AddressOf OldColour)), "Open"), Start(0, 0))
+            Assert.Equal(OldColour(5).ToArgb(), Diagram(form).GetPixel(5 * 16 + 8, 136).ToArgb())
+            CType(form.Controls("chkColoredLines"), CheckBox).Checked = False
+            Assert.Equal(Color.Black.ToArgb(), Diagram(form).GetPixel(5 * 16 + 8, 136).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Sub J7_SaveTPLWritesTheOldPaletteInTheNewOrder()
+        Using form = Open()
+            LoadBoth(form)
+            Dim file = TempFile(".tpl")
+            Click(form, "btnSaveTPL", Pick(file, "Save"))
+            Dim expected As New List(Of Byte) From {&H54, &H50, &H4C, 0, 0, 0, 0}
+            For slot = 0 To 14
+                expected.AddRange({SavedColour(slot).R, SavedColour(slot).G, SavedColour(slot).B})
+            Next
+            Assert.Equal(expected, IO.File.ReadAllBytes(file))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub J8_SaveBINWritesTheOldPaletteInTheNewOrder()
+        Using form = Open()
+            LoadBoth(form)
+            Dim file = TempFile(".bin")
+            Click(form, "btnSaveBIN", Pick(file, "Save"))
+            Dim expected As New List(Of Byte) From {0, 0}
+            For slot = 0 To 14
+                expected.AddRange({CByte(SavedColour(slot).B >> 4), CByte(SavedColour(slot).G Or (SavedColour(slot).R >> 4))})
+            Next
+            Assert.Equal(expected, IO.File.ReadAllBytes(file))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub J9_SaveASMWritesFourLinesOfWords()
+        Using form = Open()
+            LoadBoth(form)
+            Dim file = TempFile(".asm")
+            Click(form, "btnSaveASM", Pick(file, "Save"))
+            Dim words = Enumerable.Range(0, 15).Select(Function(slot) String.Format("$0{0:X}{1:X}{2:X}", SavedColour(slot).B >> 4, SavedColour(slot).G >> 4, SavedColour(slot).R >> 4)).ToList()
+            words.Insert(0, "$0000")
+            Dim lines = IO.File.ReadAllText(file).Split({vbCrLf}, StringSplitOptions.None)
+            Assert.Matches("^Pal_[0-9A-F]{16}:$", lines(0))
+            Assert.Equal(Enumerable.Range(0, 4).Select(Function(n) vbTab & vbTab & "dc.w" & vbTab & String.Join(", ", words.Skip(n * 4).Take(4))), lines.Skip(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub J10_ConvertArtRewritesPixelsInPlace()
+        Using form = Open()
+            LoadBoth(form)
+            ' Pixel 1 (old 0) becomes 11, pixel 15 (old 14) becomes 1, pixel 6 (old 5) becomes 10, 0 stays.
+            Dim file = TempFile(".bin")
+            IO.File.WriteAllBytes(file, {&H0, &H10, &H1, &HF6, &H60})
+            Click(form, "btnConvertArt", Pick(file, "Open"), Message("Overwrite source file with converted artwork?", "Yes"))
+            Assert.Equal(New Byte() {&H0, &HB0, &HB, &H1A, &HA0}, IO.File.ReadAllBytes(file))
+        End Using
+    End Sub
+End Class
