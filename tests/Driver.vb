@@ -19,16 +19,14 @@ Friend Module Driver
             Sub()
                 Dim dialog = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f IsNot form AndAlso f.Visible)
                 If dialog Is Nothing Then Exit Sub
-                If seen.Contains(dialog) Then
-                    waited += 1
-                    If waited < 40 Then Exit Sub
-                    fault = If(fault, "The dialog stayed open: " & dialog.Text)
-                    dialog.Close()
-                    Exit Sub
-                End If
-                waited = 0
-                seen.Add(dialog)
                 Try
+                    If seen.Contains(dialog) Then
+                        waited += 1
+                        If waited = 40 Then Throw New Exception("The dialog stayed open: " & dialog.Text)
+                        Exit Sub
+                    End If
+                    waited = 0
+                    seen.Add(dialog)
                     If pending.Count = 0 Then Throw New Exception("Unexpected dialog: " & dialog.Text)
                     pending.Dequeue()(dialog)
                 Catch ex As Exception
@@ -65,7 +63,7 @@ Friend Module Driver
                End Sub
     End Function
 
-    ''' <summary>Reads a message box's text (Mono keeps it in a private field) and presses a button.</summary>
+    ''' <summary>Checks a message box's text (Mono keeps it in a private field) and presses a button.</summary>
     Function Message(text As String, button As String) As Action(Of Form)
         Return Sub(dialog)
                    Assert.Equal(text, dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog))
@@ -82,7 +80,7 @@ Friend Module Driver
         Return Nothing
     End Function
 
-    ''' <summary>Presses (MouseDown) or releases (MouseUp) the mouse on the diagram.</summary>
+    ''' <summary>Presses (OnMouseDown) or releases (OnMouseUp) the mouse on the diagram.</summary>
     Sub Mouse(form As Form, handler As String, x As Integer, y As Integer)
         GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.Controls("pnlDiagram"), {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
@@ -96,6 +94,11 @@ Friend Module Driver
         Dim picture As New Bitmap(panel.Width, panel.Height)
         panel.DrawToBitmap(picture, New Rectangle(0, 0, panel.Width, panel.Height))
         Return picture
+    End Function
+
+    Function Row(form As Form, y As Integer) As List(Of Integer)
+        Dim picture = Diagram(form)
+        Return Enumerable.Range(0, 15).Select(Function(i) picture.GetPixel(i * 16 + 8, y).ToArgb()).ToList()
     End Function
 
     ''' <summary>The old test palette, as loaded: every channel keeps its top 3 bits only.</summary>
@@ -113,34 +116,29 @@ Friend Module Driver
         Return OldColour(If(slot < 10, 14 - slot, slot - 10))
     End Function
 
+    Function Palette(colour As Func(Of Integer, Color), Optional count As Integer = 15) As IEnumerable(Of Color)
+        Return Enumerable.Range(0, count).Select(colour)
+    End Function
+
+    Function Argb(colour As Func(Of Integer, Color)) As List(Of Integer)
+        Return Palette(colour).Select(Function(c) c.ToArgb()).ToList()
+    End Function
+
     Function TempFile(extension As String) As String
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & extension)
     End Function
 
-    ''' <summary>A TPL file of the given colours, with low bits set that loading must drop.</summary>
+    ''' <summary>A TPL or BIN file of the given colours, with low bits set that loading must drop.</summary>
     Function WriteTPL(colours As IEnumerable(Of Color)) As String
-        Dim bytes As New List(Of Byte) From {&H54, &H50, &H4C, 0}
-        For Each c In colours
-            bytes.AddRange({CByte(c.R Or 31), CByte(c.G Or 31), CByte(c.B Or 31)})
-        Next
         Dim file = TempFile(".tpl")
-        IO.File.WriteAllBytes(file, bytes.ToArray())
+        IO.File.WriteAllBytes(file, {&H54, &H50, &H4C, 0}.Concat(colours.SelectMany(Function(c) {c.R Or 31, c.G Or 31, c.B Or 31})).Select(Function(b) CByte(b)).ToArray())
         Return file
     End Function
 
-    ''' <summary>A BIN file of the given colours, with low bits set that loading must drop.</summary>
     Function WriteBIN(colours As IEnumerable(Of Color)) As String
-        Dim bytes As New List(Of Byte)
-        For Each c In colours
-            bytes.AddRange({CByte((c.B >> 4) Or &HF1), CByte(c.G Or &H10 Or (c.R >> 4) Or 1)})
-        Next
         Dim file = TempFile(".bin")
-        IO.File.WriteAllBytes(file, bytes.ToArray())
+        IO.File.WriteAllBytes(file, colours.SelectMany(Function(c) {(c.B >> 4) Or &HF1, c.G Or &H10 Or (c.R >> 4) Or 1}).Select(Function(b) CByte(b)).ToArray())
         Return file
-    End Function
-
-    Function Palette(colour As Func(Of Integer, Color), Optional count As Integer = 15) As IEnumerable(Of Color)
-        Return Enumerable.Range(0, count).Select(colour)
     End Function
 
     ''' <summary>Loads the old test palette from TPL and the new one from BIN.</summary>

@@ -31,8 +31,7 @@ Public Class JobTests
         Using form = Open()
             Dim file = WriteTPL(Palette(Function(i) If(i < 2, Color.White, OldColour(i - 2)), 17))
             Click(form, "btnOldTPL", Pick(file, "Open"), Start(2, 2))
-            Dim picture = Diagram(form)
-            Assert.All(Enumerable.Range(0, 15), Sub(i) Assert.Equal(OldColour(i).ToArgb(), picture.GetPixel(i * 16 + 8, 8).ToArgb()))
+            Assert.Equal(Argb(AddressOf OldColour), Row(form, 8))
         End Using
     End Sub
 
@@ -40,8 +39,7 @@ Public Class JobTests
     Sub J3_LoadBINReadsFifteenMaskedColours()
         Using form = Open()
             Click(form, "btnOldBIN", Pick(WriteBIN(Palette(AddressOf OldColour)), "Open"), Start(0, 0))
-            Dim picture = Diagram(form)
-            Assert.All(Enumerable.Range(0, 15), Sub(i) Assert.Equal(OldColour(i).ToArgb(), picture.GetPixel(i * 16 + 8, 8).ToArgb()))
+            Assert.Equal(Argb(AddressOf OldColour), Row(form, 8))
         End Using
     End Sub
 
@@ -49,9 +47,8 @@ Public Class JobTests
     Sub J4_LoadingANewPaletteMatchesColoursThenFillsTheLowestUnused()
         Using form = Open()
             LoadBoth(form)
-            Dim picture = Diagram(form)
-            Assert.All(Enumerable.Range(0, 15), Sub(j) Assert.Equal(SavedColour(j).ToArgb(), picture.GetPixel(j * 16 + 8, 258).ToArgb()))
-            Assert.All(Enumerable.Range(0, 15), Sub(j) Assert.Equal(NewColour(j).ToArgb(), picture.GetPixel(j * 16 + 8, 266).ToArgb()))
+            Assert.Equal(Argb(AddressOf SavedColour), Row(form, 258))
+            Assert.Equal(Argb(AddressOf NewColour), Row(form, 266))
         End Using
     End Sub
 
@@ -62,11 +59,10 @@ Public Class JobTests
             ' Old 0 goes to new 10 and old 11 to new 3; the drag swaps them.
             Mouse(form, "OnMouseDown", 8, 8)
             Mouse(form, "OnMouseUp", 56, 264)
-            Dim picture = Diagram(form)
-            Dim landed = Enumerable.Range(0, 15).Select(Function(j) picture.GetPixel(j * 16 + 8, 258).ToArgb()).ToList()
+            Dim landed = Row(form, 258)
             Assert.Equal(OldColour(0).ToArgb(), landed(3))
             Assert.Equal(OldColour(11).ToArgb(), landed(10))
-            Assert.Equal(Palette(AddressOf OldColour).Select(Function(c) c.ToArgb()).OrderBy(Function(c) c), landed.OrderBy(Function(c) c))
+            Assert.Equal(Argb(AddressOf OldColour).OrderBy(Function(c) c), landed.OrderBy(Function(c) c))
         End Using
     End Sub
 

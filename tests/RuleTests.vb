@@ -1,29 +1,24 @@
 ''' <summary>The rules and error paths that the jobs rest on.</summary>
 Public Class RuleTests
-    Private Shared Function OldRow(form As Form) As List(Of Integer)
-        Dim picture = Diagram(form)
-        Return Enumerable.Range(0, 15).Select(Function(i) picture.GetPixel(i * 16 + 8, 8).ToArgb()).ToList()
-    End Function
-
     <Fact>
     Sub TooFewEntriesSaysSoAndLoadsNothing()
         Using form = Open()
-            Dim before = OldRow(form)
+            Dim before = Row(form, 8)
             Click(form, "btnOldTPL", Pick(WriteTPL(Palette(AddressOf OldColour, 14)), "Open"), Message("Not enough palette entries.", "OK"))
             Click(form, "btnOldBIN", Pick(WriteBIN(Palette(AddressOf OldColour, 14)), "Open"), Message("Not enough palette entries.", "OK"))
-            Assert.Equal(before, OldRow(form))
+            Assert.Equal(before, Row(form, 8))
         End Using
     End Sub
 
     <Fact>
     Sub CancelInEitherDialogLoadsNothing()
         Using form = Open()
-            Dim before = OldRow(form)
+            Dim before = Row(form, 8)
             Dim file = WriteTPL(Palette(AddressOf OldColour))
             Click(form, "btnOldTPL", Press("Cancel"))
             Click(form, "btnOldTPL", Pick(file, "Open"), Press("Cancel"))
             Click(form, "btnOldBIN", Pick(WriteBIN(Palette(AddressOf OldColour)), "Open"), Press("Cancel"))
-            Assert.Equal(before, OldRow(form))
+            Assert.Equal(before, Row(form, 8))
         End Using
     End Sub
 
@@ -34,12 +29,12 @@ Public Class RuleTests
             Dim tpl = TempFile(".tpl"), bin = TempFile(".bin")
             Click(form, "btnSaveTPL", Pick(tpl, "Save"))
             Click(form, "btnSaveBIN", Pick(bin, "Save"))
-            Dim expected = Palette(AddressOf SavedColour).Select(Function(c) c.ToArgb()).ToList()
+            Dim expected = Argb(AddressOf SavedColour)
             Click(form, "btnOldTPL", Pick(tpl, "Open"), Start(1, 1))
-            Assert.Equal(expected, OldRow(form))
+            Assert.Equal(expected, Row(form, 8))
             Click(form, "btnOldBIN", Pick(WriteBIN(Palette(AddressOf OldColour)), "Open"), Start(0, 0))
             Click(form, "btnOldBIN", Pick(bin, "Open"), Start(1, 1))
-            Assert.Equal(expected, OldRow(form))
+            Assert.Equal(expected, Row(form, 8))
         End Using
     End Sub
 
