@@ -17,15 +17,14 @@ Public Class Form1
     Private Source As Integer = -1
 
     Private Sub pnlDiagram_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pnlDiagram.MouseDown
-        ' A drag can only start on the old-palette row, from y 0 to 16. The 240-pixel panel width
-        ' limits e.X \ 16 to 0 to 14.
-        If e.Y > 16 Then Exit Sub
+        ' A drag can only start on the old-palette row, y 0 to 16, in one of columns 0 to 14.
+        If e.Y > 16 OrElse e.X \ 16 > 14 Then Exit Sub
         Source = e.X \ 16
     End Sub
 
     Private Sub pnlDiagram_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pnlDiagram.MouseUp
-        ' A drop only counts on the new-palette row, which starts at y 256.
-        If e.Y < 256 Then Exit Sub
+        ' A drop only counts on the new-palette row, which starts at y 256, in one of columns 0 to 14.
+        If e.Y < 256 OrElse e.X < 0 OrElse e.X \ 16 > 14 Then Exit Sub
         If Source = -1 Then Exit Sub
         ' This is a swap. Whichever old entry already pointed at the target takes Source's
         ' previous target, so Changes stays a permutation.
@@ -182,7 +181,7 @@ Public Class Form1
         For i = 0 To 14
             Changes(i) = -1
             For j = 0 To 14
-                If OldPal(i) = NewPal(j) Then
+                If OldPal(i) = NewPal(j) AndAlso remUnused.Contains(j) Then
                     Changes(i) = j
                     remUnused.Remove(j)
                     Exit For

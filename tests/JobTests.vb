@@ -49,6 +49,11 @@ Public Class JobTests
             LoadBoth(form)
             Assert.Equal(Argb(AddressOf SavedColour), Row(form, 258))
             Assert.Equal(Argb(AddressOf NewColour), Row(form, 266))
+            ' Two old entries of one colour take two different new entries.
+            Dim twin = Palette(Function(i) OldColour(If(i = 13, 14, i)))
+            Click(form, "btnOldTPL", Pick(WriteTPL(twin), "Open"), Start(0, 0))
+            Click(form, "btnNewBIN", Pick(WriteBIN(Palette(AddressOf NewColour)), "Open"), Start(0, 0))
+            Assert.Equal(twin.Select(Function(c) c.ToArgb()).OrderBy(Function(c) c), Row(form, 258).OrderBy(Function(c) c))
         End Using
     End Sub
 
@@ -63,6 +68,13 @@ Public Class JobTests
             Assert.Equal(OldColour(0).ToArgb(), landed(3))
             Assert.Equal(OldColour(11).ToArgb(), landed(10))
             Assert.Equal(Argb(AddressOf OldColour).OrderBy(Function(c) c), landed.OrderBy(Function(c) c))
+            ' A press right of entry 14, or a release past either edge, moves nothing.
+            Mouse(form, "OnMouseDown", 250, 8)
+            Mouse(form, "OnMouseUp", 56, 264)
+            Mouse(form, "OnMouseDown", 8, 8)
+            Mouse(form, "OnMouseUp", 300, 264)
+            Mouse(form, "OnMouseUp", -20, 264)
+            Assert.Equal(landed, Row(form, 258))
         End Using
     End Sub
 
