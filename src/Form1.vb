@@ -40,13 +40,17 @@ Public Class Form1
 
     Private Sub pnlDiagram_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlDiagram.Paint
         For i = 0 To 14
-            e.Graphics.FillRectangle(New SolidBrush(NewPal(i)), i * 16, 256, 16, 16)
+            Using NewBrush As New SolidBrush(NewPal(i))
+                e.Graphics.FillRectangle(NewBrush, i * 16, 256, 16, 16)
+            End Using
         Next
         For i = 0 To 14
-            e.Graphics.FillRectangle(New SolidBrush(OldPal(i)), i * 16, 0, 16, 16)
-            e.Graphics.DrawLine(IIf(chkColoredLines.Checked, New Pen(OldPal(i)), Pens.Black), i * 16 + 8, 16, Changes(i) * 16 + 8, 256)
-            ' This 4-pixel strip on the new cell shows which old colour lands there.
-            e.Graphics.FillRectangle(New SolidBrush(OldPal(i)), Changes(i) * 16, 256, 16, 4)
+            Using OldBrush As New SolidBrush(OldPal(i)), LinePen As New Pen(If(chkColoredLines.Checked, OldPal(i), Color.Black))
+                e.Graphics.FillRectangle(OldBrush, i * 16, 0, 16, 16)
+                e.Graphics.DrawLine(LinePen, i * 16 + 8, 16, Changes(i) * 16 + 8, 256)
+                ' This 4-pixel strip on the new cell shows which old colour lands there.
+                e.Graphics.FillRectangle(OldBrush, Changes(i) * 16, 256, 16, 4)
+            End Using
         Next
     End Sub
 
