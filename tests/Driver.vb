@@ -141,9 +141,9 @@ Friend Module Driver
         Return file
     End Function
 
-    ''' <summary>Loads the old test palette from TPL and the new one from BIN.</summary>
-    Sub LoadBoth(form As Form)
-        Click(form, "btnOldTPL", Pick(WriteTPL(Palette(AddressOf OldColour)), "Open"), Start(0, 0))
+    ''' <summary>Loads the old test palette (or the given one) from TPL and the new one from BIN.</summary>
+    Sub LoadBoth(form As Form, Optional old As IEnumerable(Of Color) = Nothing)
+        Click(form, "btnOldTPL", Pick(WriteTPL(If(old, Palette(AddressOf OldColour))), "Open"), Start(0, 0))
         Click(form, "btnNewBIN", Pick(WriteBIN(Palette(AddressOf NewColour)), "Open"), Start(0, 0))
     End Sub
 End Module

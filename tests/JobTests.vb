@@ -51,8 +51,7 @@ Public Class JobTests
             Assert.Equal(Argb(AddressOf NewColour), Row(form, 266))
             ' Two old entries of one colour take two different new entries.
             Dim twin = Palette(Function(i) OldColour(If(i = 13, 14, i)))
-            Click(form, "btnOldTPL", Pick(WriteTPL(twin), "Open"), Start(0, 0))
-            Click(form, "btnNewBIN", Pick(WriteBIN(Palette(AddressOf NewColour)), "Open"), Start(0, 0))
+            LoadBoth(form, twin)
             Assert.Equal(twin.Select(Function(c) c.ToArgb()).OrderBy(Function(c) c), Row(form, 258).OrderBy(Function(c) c))
         End Using
     End Sub
