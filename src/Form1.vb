@@ -73,12 +73,12 @@ Public Class Form1
 
             ' A TPL file has a 4-byte header and then 3 bytes per entry. For example, a 52-byte
             ' file gives 16 entries, so the start index can be 0 or 1.
-            Dim numPalette As Integer = CInt((My.Computer.FileSystem.GetFileInfo(.FileName).Length - 4) \ 3)
-            If numPalette < 15 Then
+            Dim numEntries As Integer = CInt((My.Computer.FileSystem.GetFileInfo(.FileName).Length - 4) \ 3)
+            If numEntries < 15 Then
                 MsgBox("Not enough palette entries.")
                 Exit Sub
             End If
-            frmLoadPal.nudStart.Maximum = numPalette - 15
+            frmLoadPal.nudStart.Maximum = numEntries - 15
 
             If (frmLoadPal.ShowDialog(Me) = Windows.Forms.DialogResult.Cancel) Then Exit Sub
             Dim start As Integer = frmLoadPal.nudStart.Value
@@ -99,12 +99,12 @@ Public Class Form1
         With dlgOpen
             .Filter = "BIN files (*.bin)|*.bin"
             If .ShowDialog(Me) = Windows.Forms.DialogResult.Cancel Then Exit Sub
-            Dim numPalette As Integer = CInt(My.Computer.FileSystem.GetFileInfo(.FileName).Length \ 2)
-            If numPalette < 15 Then
+            Dim numEntries As Integer = CInt(My.Computer.FileSystem.GetFileInfo(.FileName).Length \ 2)
+            If numEntries < 15 Then
                 MsgBox("Not enough palette entries.")
                 Exit Sub
             End If
-            frmLoadPal.nudStart.Maximum = numPalette - 15
+            frmLoadPal.nudStart.Maximum = numEntries - 15
 
             If (frmLoadPal.ShowDialog(Me) = Windows.Forms.DialogResult.Cancel) Then Exit Sub
             Dim start As Integer = frmLoadPal.nudStart.Value
