@@ -1,9 +1,9 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>One test for each job, J1 to J10, driving Form1 through its own buttons and dialogs.</summary>
+''' <summary>One test for each job, driving Form1 through its own buttons and dialogs.</summary>
 Public Class JobTests
     <Fact>
-    Sub J1_TheProgramOpensForm1WithStraightLines()
+    Sub TheProgramOpensForm1WithStraightLines()
         Dim title As String = Nothing, straight As Boolean
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
@@ -27,7 +27,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J2_LoadTPLReadsFifteenMaskedColours()
+    Sub LoadTPLReadsFifteenMaskedColours()
         Using form = Open()
             Dim file = WriteTPL(Palette(Function(i) If(i < 2, Color.White, OldColour(i - 2)), 17))
             Click(form, "btnOldTPL", Pick(file, "Open"), Start(2, 2))
@@ -36,7 +36,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J3_LoadBINReadsFifteenMaskedColours()
+    Sub LoadBINReadsFifteenMaskedColours()
         Using form = Open()
             Click(form, "btnOldBIN", Pick(WriteBIN(Palette(AddressOf OldColour)), "Open"), Start(0, 0))
             Assert.Equal(Argb(AddressOf OldColour), Row(form, 8))
@@ -44,7 +44,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J4_LoadingANewPaletteMatchesColoursThenFillsTheLowestUnused()
+    Sub LoadingANewPaletteMatchesColoursThenFillsTheLowestUnused()
         Using form = Open()
             LoadBoth(form)
             Assert.Equal(Argb(AddressOf SavedColour), Row(form, 258))
@@ -57,7 +57,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J5_DraggingSwapsTheTwoTargets()
+    Sub DraggingSwapsTheTwoTargets()
         Using form = Open()
             LoadBoth(form)
             ' Old 0 goes to new 10 and old 11 to new 3; the drag swaps them.
@@ -78,7 +78,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J6_ColoredLinesUseTheOldColoursOrBlack()
+    Sub ColoredLinesUseTheOldColoursOrBlack()
         Using form = Open()
             Click(form, "btnOldTPL", Pick(WriteTPL(Palette(AddressOf OldColour)), "Open"), Start(0, 0))
             Assert.Equal(OldColour(5).ToArgb(), Diagram(form).GetPixel(5 * 16 + 8, 136).ToArgb())
@@ -88,7 +88,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J7_SaveTPLWritesTheOldPaletteInTheNewOrder()
+    Sub SaveTPLWritesTheOldPaletteInTheNewOrder()
         Using form = Open()
             LoadBoth(form)
             Dim file = TempFile(".tpl")
@@ -102,7 +102,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J8_SaveBINWritesTheOldPaletteInTheNewOrder()
+    Sub SaveBINWritesTheOldPaletteInTheNewOrder()
         Using form = Open()
             LoadBoth(form)
             Dim file = TempFile(".bin")
@@ -116,7 +116,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J9_SaveASMWritesFourLinesOfWords()
+    Sub SaveASMWritesFourLinesOfWords()
         Using form = Open()
             LoadBoth(form)
             Dim file = TempFile(".asm")
@@ -130,7 +130,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Sub J10_ConvertArtRewritesPixelsInPlace()
+    Sub ConvertArtRewritesPixelsInPlace()
         Using form = Open()
             LoadBoth(form)
             ' Pixel 1 (old 0) becomes 11, pixel 15 (old 14) becomes 1, pixel 6 (old 5) becomes 10, 0 stays.
