@@ -42,13 +42,13 @@ Public Class RuleTests
     Sub DragCountsOnlyFromTheOldRowToTheNewRow()
         Using form = Open()
             LoadBoth(form)
-            Dim before = Diagram(form).GetPixel(3 * 16 + 8, 258)
+            Dim before = Row(form, 258)
             Mouse(form, "OnMouseDown", 8, 100)
             Mouse(form, "OnMouseUp", 56, 264)
-            Assert.Equal(before, Diagram(form).GetPixel(3 * 16 + 8, 258))
+            Assert.Equal(before, Row(form, 258))
             Mouse(form, "OnMouseDown", 8, 8)
             Mouse(form, "OnMouseUp", 56, 200)
-            Assert.Equal(before, Diagram(form).GetPixel(3 * 16 + 8, 258))
+            Assert.Equal(before, Row(form, 258))
         End Using
     End Sub
 
